@@ -44,7 +44,7 @@ Public Partial Class Thumbs
 
                         ' Encoding keeps quotes in a file name from ending the script string
                         ' early.
-                        img.Attributes.Add("onclick", "window.location.href='" & System.Web.HttpUtility.JavaScriptStringEncode(tFile) & "';")
+                        img.Attributes.Add("onclick", "window.location.href='" & System.Web.HttpUtility.JavaScriptStringEncode(Uri.EscapeDataString(tFile)) & "';")
 
                         img.Style.Add("cursor", "hand")
                         plcThumbs.Controls.Add(img)
