@@ -18,9 +18,8 @@ Public Partial Class Thumbs
                 Dim ThumbData As Byte() = myDB.GetThumbData(requestedThumb)
 
                 Response.Clear()
-                ' The MIME type comes from the requested name's extension, so "photo.JPG" is sent
-                ' as "image/jpg".
-                Response.ContentType = "image/" & Path.GetExtension(requestedThumb).ToLower.Replace(".", "")
+                ' Cached thumbnails are JPEG data, whatever the picture's own type.
+                Response.ContentType = "image/jpeg"
                 Response.BinaryWrite(ThumbData)
                 Response.Flush()
                 ' Ending the response here keeps the page markup from being appended after the

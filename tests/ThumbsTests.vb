@@ -13,7 +13,7 @@ Public Class ThumbsTests
     <Fact>
     Public Sub ThumbnailIsTheStoredImage()
         Dim data As Byte() = Web.DownloadData("sample/thumbs.aspx?thumb=Beach+%26+Sea+%232.JPG")
-        Assert.Equal("image/jpg", Web.ResponseHeaders("Content-Type"))
+        Assert.Equal("image/jpeg", Web.ResponseHeaders("Content-Type"))
         Assert.Equal(Web.DownloadData("sample/thumbnails/Beach%20%26%20Sea%20%232.JPG"), data)
     End Sub
 
